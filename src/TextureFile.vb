@@ -11,30 +11,30 @@ Public Class TextureFile
             input.ReadInt32() 'File length
             ' The second of five leading Int32s is the texture count, and the offset table starts
             ' at byte 20.
-            Dim firstTex = input.ReadInt32()
+            Dim textureCount = input.ReadInt32()
             input.ReadInt32()
             input.ReadInt32()
             input.ReadInt32()
 
-            For i = 0 To firstTex - 1
-                Dim nextTex = input.ReadInt32()
+            For i = 0 To textureCount - 1
+                Dim offset = input.ReadInt32()
 
                 ' Offsets must lie past the table and inside the file, so 10 textures need offsets
                 ' of at least 60.
-                If (nextTex < ((firstTex * 4) + 20) Or nextTex >= input.BaseStream.Length) Then
+                If (offset < ((textureCount * 4) + 20) Or offset >= input.BaseStream.Length) Then
                     Throw New System.IO.InvalidDataException()
                 End If
 
                 If i > 0 Then
 
                     ' Offsets must not decrease; equal offsets are allowed.
-                    If nextTex < Textures(i - 1).Address Then
+                    If offset < Textures(i - 1).Address Then
                         Throw New System.IO.InvalidDataException()
                     End If
 
                 End If
 
-                Textures.Add(New Texture() With {.Address = nextTex})
+                Textures.Add(New Texture() With {.Address = offset})
 
             Next
 
