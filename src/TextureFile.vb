@@ -108,18 +108,18 @@ Public Class TextureFile
 
                                     ' 5-5-5 RGB with the top bit ignored; shifting by 3 maps 31 to
                                     ' 248.
-                                    pixel.SetPixel(x, y, System.Drawing.Color.FromArgb((((CUShort(p >> 10)) And &H1F) << 3), (((CUShort(p >> 5)) And &H1F) << 3), (((CUShort(p)) And &H1F) << 3)))
+                                    pixel.SetPixel(x, y, System.Drawing.Color.FromArgb(((p >> 10) And &H1F) << 3, ((p >> 5) And &H1F) << 3, (p And &H1F) << 3))
 
                                 Case TextureFormat.Masked
 
                                     ' Bit 15 makes the pixel either fully transparent or fully
                                     ' opaque.
-                                    pixel.SetPixel(x, y, System.Drawing.Color.FromArgb(If(CUShort(p >> 15) = 0, &H0, &HFF), (((CUShort(p >> 10)) And &H1F) << 3), (((CUShort(p >> 5)) And &H1F) << 3), (((CUShort(p)) And &H1F) << 3)))
+                                    pixel.SetPixel(x, y, System.Drawing.Color.FromArgb(If((p >> 15) = 0, &H0, &HFF), ((p >> 10) And &H1F) << 3, ((p >> 5) And &H1F) << 3, (p And &H1F) << 3))
 
                                 Case TextureFormat.Alpha
 
                                     ' 4-4-4-4 ARGB; shifting by 4 maps 15 to 240.
-                                    pixel.SetPixel(x, y, System.Drawing.Color.FromArgb((((CUShort(p >> 12)) And &HF) << 4), (((CUShort(p >> 8)) And &HF) << 4), (((CUShort(p >> 4)) And &HF) << 4), (((CUShort(p)) And &HF) << 4)))
+                                    pixel.SetPixel(x, y, System.Drawing.Color.FromArgb(((p >> 12) And &HF) << 4, ((p >> 8) And &HF) << 4, ((p >> 4) And &HF) << 4, (p And &HF) << 4))
 
                             End Select
                         Next
