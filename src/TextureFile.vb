@@ -1,5 +1,3 @@
-Imports System.Drawing.Imaging
-
 Public Class TextureFile
 
     Public Textures As List(Of Texture) = New List(Of Texture)()
