@@ -2,9 +2,9 @@ Public Class TextureFile
 
     Public Textures As List(Of Texture) = New List(Of Texture)()
 
-    Public Sub New(ByVal [file] As String)
+    Public Sub New(ByVal file As String)
 
-        Using input = New System.IO.BinaryReader(New IO.FileStream([file], IO.FileMode.Open, IO.FileAccess.Read))
+        Using input = New System.IO.BinaryReader(New IO.FileStream(file, IO.FileMode.Open, IO.FileAccess.Read))
 
             input.ReadInt32() 'File length
             ' The second of five leading Int32s is the texture count, and the offset table starts
